@@ -24,7 +24,7 @@ Public NotInheritable Class ExpiredDialog
             Dim sBuff As String = New String(Chr(32), 300)
             ' FindExecutable needs an existing .htm file to find the default browser, so one is
             ' written first and deleted after the lookup.
-            Dim sFilename As String = Application.StartupPath + "\tempFile.htm"
+            Dim sFilename As String = Application.StartupPath + "/tempFile.htm"
             Dim sStream As IO.StreamWriter
             sStream = IO.File.CreateText(sFilename)
             sStream.Write("<html></html>")

@@ -51,7 +51,7 @@ Module WARegistry
     '------------------------------------------------------------
     Public Function IsRegistryCreated(ByVal applicationName As String) As Boolean
         Dim appKey As RegistryKey
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & applicationName, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & applicationName, True)
 
         If Not appKey Is Nothing Then
             Return True
@@ -78,7 +78,7 @@ Module WARegistry
     Public Function CreateExpirySetting(ByVal ApplicationName As String, ByVal startDate As Date, ByVal evaluationPeriod As Integer) As Boolean
         Dim appKey As RegistryKey
 
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
 
         appKey.SetValue("t1", Encrypt(startDate.ToString))
         appKey.SetValue("P", Encrypt(evaluationPeriod.ToString))
@@ -91,7 +91,7 @@ Module WARegistry
 
         Try
             Dim appKey As RegistryKey
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
             appKey.SetValue("P", Encrypt("0"))
         Catch ex As Exception
 
@@ -108,8 +108,8 @@ Module WARegistry
         Dim appKey1 As RegistryKey
         Dim value As String
 
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & applicationName, True)
-        appKey1 = Registry.LocalMachine.OpenSubKey("Software\\" & permanentKey & "\\" & applicationName, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & applicationName, True)
+        appKey1 = Registry.LocalMachine.OpenSubKey("Software\" & permanentKey & "\" & applicationName, True)
 
         If Not appKey Is Nothing Then
             value = Decrypt(appKey.GetValue("t2"))
@@ -176,10 +176,10 @@ Module WARegistry
         Dim appKey As RegistryKey
         Try
 
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
             If appKey Is Nothing Then
 
-                appKey = Registry.LocalMachine.OpenSubKey("Software\\" & permanentKey & "\\" & ApplicationName, True)
+                appKey = Registry.LocalMachine.OpenSubKey("Software\" & permanentKey & "\" & ApplicationName, True)
                 If appKey Is Nothing Then
                     GetRegistrationKey = getNodeValue("key")
                 Else
@@ -206,13 +206,13 @@ Module WARegistry
         Dim adate As Date
         Dim appKey As RegistryKey
         If parentKey = Nothing Then
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
         Else
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\" & ApplicationName, True)
         End If
 
         startdate = CDate(Decrypt(appKey.GetValue("t1")))
-        period = CInt(Decrypt(appKey.GetValue("p")))
+        period = CInt(Decrypt(appKey.GetValue("P")))
 
         adate = startdate.AddDays(period)
 
@@ -225,7 +225,7 @@ Module WARegistry
     Public Function RegisterProduct(ByVal applicationName As String) As Boolean
         Dim appKey As RegistryKey
         Dim regString As String
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & applicationName, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & applicationName, True)
         regString = Encrypt("Registered")
 
         appKey.SetValue("t2", regString)
@@ -289,7 +289,7 @@ L0:
 
         parentRegKey = swKey.CreateSubKey(parentKey)
         XML_File = fileName
-        swKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\", True)
+        swKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\", True)
 
         appRegKey = swKey.CreateSubKey(ApplicationName)
 
@@ -307,7 +307,7 @@ L0:
     Public Function CreatePermanentSetting(ByVal parentKey As String, ByVal ApplicationName As String, ByVal startDate As Date, ByVal evaluationPeriod As Integer) As Boolean
         Dim appKey As RegistryKey
 
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\" & ApplicationName, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\" & ApplicationName, True)
 
         appKey.SetValue("t1", Encrypt(startDate.ToString))
         addNewNode("t1", Encrypt(startDate.ToString))
@@ -327,9 +327,9 @@ L0:
     Public Sub setNoOfDaysUsed(ByVal parentKey As String, ByVal ApplicationName As String, ByVal days As Integer)
         Dim appKey As RegistryKey
         If parentKey = Nothing Then
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
         Else
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\" & ApplicationName, True)
             updateNode("G", Encrypt(days.ToString))
         End If
         appKey.SetValue("G", Encrypt(days.ToString))
@@ -338,9 +338,9 @@ L0:
     Public Function getNoOfDaysUsed(ByVal parentKey As String, ByVal ApplicationName As String) As Integer
         Dim appKey As RegistryKey
         If parentKey = Nothing Then
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & ApplicationName, True)
         Else
-            appKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\" & ApplicationName, True)
+            appKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\" & ApplicationName, True)
         End If
         Return Integer.Parse(Decrypt(appKey.GetValue("G")))
 
@@ -349,9 +349,9 @@ L0:
     Public Function IsPermanentKeyCreated(ByVal parentKey As String, ByVal applicationName As String) As Boolean
         Dim appKey As RegistryKey
         Dim appKey1 As RegistryKey
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & parentKey, True)
         If Not appKey Is Nothing Then
-            appKey1 = Registry.LocalMachine.OpenSubKey("Software\\" & parentKey & "\\" & applicationName, True)
+            appKey1 = Registry.LocalMachine.OpenSubKey("Software\" & parentKey & "\" & applicationName, True)
             If appKey1 Is Nothing Then
                 Return False
             End If
@@ -448,8 +448,8 @@ L0:
         Dim appReg As RegistryKey
         Dim permReg As RegistryKey
         Dim vStr As String
-        appReg = Registry.LocalMachine.OpenSubKey("Software\\" & appKey, True)
-        permReg = Registry.LocalMachine.OpenSubKey("Software\\" & permKey, True)
+        appReg = Registry.LocalMachine.OpenSubKey("Software\" & appKey, True)
+        permReg = Registry.LocalMachine.OpenSubKey("Software\" & permKey, True)
 
         For Each vStr In regVal
             If appReg.GetValue(vStr) = permReg.GetValue(vStr) Then
@@ -464,7 +464,7 @@ L0:
         Dim permReg As RegistryKey
         Dim vStr As String
 
-        permReg = Registry.LocalMachine.OpenSubKey("Software\\" & permKey, True)
+        permReg = Registry.LocalMachine.OpenSubKey("Software\" & permKey, True)
 
         For Each vStr In regVal
 
@@ -486,7 +486,7 @@ L0:
 
         Dim appKey As RegistryKey
 
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & rKey, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & rKey, True)
 
         appKey.SetValue(skey, value)
     End Sub
@@ -494,7 +494,7 @@ L0:
 
         Dim appKey As RegistryKey
 
-        appKey = Registry.LocalMachine.OpenSubKey("Software\\" & rKey, True)
+        appKey = Registry.LocalMachine.OpenSubKey("Software\" & rKey, True)
         Return appKey.GetValue(skey)
     End Function
 End Module

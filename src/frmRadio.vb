@@ -33,12 +33,12 @@ Public Class frmRadio
     Private Const GCL_STYLE = (-26)
     Private Const CS_DROPSHADOW = &H20000
 
-    Public Const defaultChannel As String = "Classical"
+    Public Const defaultChannel As String = "classical"
     ''' <summary>
     ''' Compared with skin folder names using =, so it must match the folder name exactly as spelled
     ''' there.
     ''' </summary>
-    Public Const expiredChannel As String = "World"
+    Public Const expiredChannel As String = "world"
     Public Const defaultSChannel As String = "Last station used"
     Public Const defaultVolume As Int32 = 20
 
@@ -50,7 +50,7 @@ Public Class frmRadio
     Public panelImage As Image 'holds the background when panel is expanded for the skin
     Private Const maxVol As Int32 = 100 'maximum volume allowed by wmPlayer = 100
     Private vol As Double '= actual current volume
-    Public table As Dictionary(Of String, String) 'holds variables read from skin file
+    Public table As New Dictionary(Of String, String) 'holds variables read from skin file
     Private totVolImage As Int32 'total number of images for the volume bar
     Private volFileNum As Integer 'current file number of the volume bar image
     Public url As String 'url of the station stream
@@ -64,6 +64,7 @@ Public Class frmRadio
     Public skins() As String 'list of skin (channel) names
 
     Private showRegForm As Boolean
+    Private showPref As Boolean 'indicates if the command line arguments had pref
 
     Private startUp As Boolean 'indicates if the command line arguments had s
 
@@ -95,6 +96,22 @@ Public Class frmRadio
 
 #Region "Form Initialisation Procedures"
 
+    ''' <summary>
+    ''' Writes the defaults and the trial on the first run, opens the settings and the user's Run
+    ''' key, and builds the channel list. wmpThread is started by the first setUrl.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+        regFrm = New RegForm
+        If (Not WARegistry.IsRegistryCreated(WARegistry.appKey)) Then
+            addToRegistry()
+        End If
+        regKey = Registry.LocalMachine.OpenSubKey("Software\Radion", True)
+        startUpKey = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
+        wmpThread = New Thread(AddressOf run)
+        initRadio()
+    End Sub
+
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         lblBody.Visible = False
         wmPlayer.settings.autoStart = False
@@ -125,7 +142,7 @@ Public Class frmRadio
         End If
 
         If (regKey Is Nothing) Then
-            regKey = Registry.LocalMachine.OpenSubKey("Software\\Radion", True)
+            regKey = Registry.LocalMachine.OpenSubKey("Software\Radion", True)
         End If
 
 
@@ -197,7 +214,7 @@ Public Class frmRadio
 
     Private Sub applySkin(ByVal skinName As String)
         Try
-            readSkin(Application.StartupPath & "\skins\" & skinName & "\" & skinName & ".xml", skinName, Me)
+            readSkin(Application.StartupPath & "/skins/" & skinName & "/" & skinName & ".xml", skinName, Me)
             For Each param As String In skinValues
                 ' Each setting has its own Try, so a missing key or unreadable image leaves that
                 ' field at its previous value and the rest still load.
@@ -207,11 +224,11 @@ Public Class frmRadio
                         Case "url"
                             url = table.Item(param)
                         Case "offImage"
-                            offImage = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & table.Item(param))
+                            offImage = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & table.Item(param))
                         Case "onImage"
-                            onImage = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & table.Item(param))
+                            onImage = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & table.Item(param))
                         Case "panelImage"
-                            panelImage = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & table.Item(param))
+                            panelImage = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & table.Item(param))
                         Case "volTotImage"
                             totVolImage = table.Item(param)
                         Case "volImagePrefix"
@@ -234,7 +251,7 @@ Public Class frmRadio
             ' Example: volume 20 with totVolImage 10 gives 0.2 * 10 = 2, so file 2 is shown.
             volFileNum = (wmPlayer.settings.volume / 100) * totVolImage
             vol = wmPlayer.settings.volume
-            lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & "OFF.png")
+            lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & "OFF.png")
             'rate of change
             rateVolIncr = (100 / totVolImage) / 100
 
@@ -243,9 +260,9 @@ Public Class frmRadio
 
 
                 If (volFileNum > 0 And volFileNum <= totVolImage) Then
-                    lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & volFileNum & ".png")
+                    lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & volFileNum & ".png")
                 Else
-                    lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & "0.png")
+                    lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & "0.png")
                 End If
             Else
                 backImage = offImage
@@ -321,7 +338,7 @@ Public Class frmRadio
             ' unmutes.
             If (isOn = True) Then
                 backImage = offImage
-                lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & "OFF.png")
+                lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & "OFF.png")
                 lblVolI.Visible = False
                 lblVolD.Visible = False
                 wmPlayer.settings.volume = 0
@@ -341,7 +358,7 @@ Public Class frmRadio
                     wmPlayer.settings.volume = vol
                 End If
 
-                lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & volFileNum & ".png")
+                lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & volFileNum & ".png")
                 lblVolI.Visible = True
                 lblVolD.Visible = True
                 ' Whatever the branch above set, the player volume ends up as the stored "v"
@@ -582,9 +599,9 @@ Public Class frmRadio
                 Try
                     ' After expiry every channel but expiredChannel uses its OFF_ avatar.
                     If (regFrm.productExpired And expiredChannel <> skins(i)) Then
-                        avatar_img = Image.FromFile(Application.StartupPath & "\skins\" & skins(i) & "\OFF_" & skins(i) & ".png")
+                        avatar_img = Image.FromFile(Application.StartupPath & "/skins/" & skins(i) & "/OFF_" & skins(i) & ".png")
                     Else
-                        avatar_img = Image.FromFile(Application.StartupPath & "\skins\" & skins(i) & "\" & skins(i) & ".png")
+                        avatar_img = Image.FromFile(Application.StartupPath & "/skins/" & skins(i) & "/" & skins(i) & ".png")
                     End If
 
                     ' Once an avatar is smaller than the target size, labelW and labelH shrink to
@@ -732,7 +749,7 @@ Public Class frmRadio
     'initialises the tool strip menu and the registry
     Private Sub initRadio()
         Dim mnu() As ToolStripMenuItem
-        Dim di As New IO.DirectoryInfo(Application.StartupPath & "\Skins")
+        Dim di As New IO.DirectoryInfo(Application.StartupPath & "/skins")
         Dim dirs() As IO.DirectoryInfo
 
         Dim strArray As New XmlDocument
@@ -767,9 +784,9 @@ Public Class frmRadio
                         skins(count) = dir.Name
                         Dim img As Bitmap
                         If (regFrm.productExpired() And expiredChannel <> dir.Name) Then
-                            img = Image.FromFile(dir.FullName & "\OFF_" & dir.Name & ".png")
+                            img = Image.FromFile(dir.FullName & "/OFF_" & dir.Name & ".png")
                         Else
-                            img = Image.FromFile(dir.FullName & "\" & dir.Name & ".png")
+                            img = Image.FromFile(dir.FullName & "/" & dir.Name & ".png")
                         End If
                         With mnu(count)
                             .Name = "mnu" & dir.Name
@@ -852,7 +869,7 @@ Public Class frmRadio
                 wmPlayer.settings.volume = vol
             End If
 
-            lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & volFileNum & ".png")
+            lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & volFileNum & ".png")
             isPanelOn = False
             ' Redrawing with Nothing closes the panel, so isPanelOn and the labels are reset along
             ' with it.
@@ -880,7 +897,7 @@ Public Class frmRadio
                 volFileNum = 0
             End If
             wmPlayer.settings.volume = vol
-            lblVol.Image = Image.FromFile(Application.StartupPath & "\skins\" & skinName & "\" & volImgP & volFileNum & ".png")
+            lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & volFileNum & ".png")
             isPanelOn = False
             createSkin(Nothing)
             showPanelLbl(False)
@@ -1138,9 +1155,9 @@ Public Class frmRadio
         Try
             Dim key As RegistryKey
             WARegistry.CreateRegistryKey("Radion")
-            key = Registry.LocalMachine.OpenSubKey("Software\\Radion", True)
+            key = Registry.LocalMachine.OpenSubKey("Software\Radion", True)
 
-            key.SetValue("InstallPath", WARegistry.Encrypt(Application.StartupPath & "\" & Me.ProductName & ".exe"))
+            key.SetValue("InstallPath", WARegistry.Encrypt(Application.StartupPath & "/" & Me.ProductName & ".exe"))
             key.SetValue("lch", WARegistry.Encrypt(defaultChannel))
             key.SetValue("sch", WARegistry.Encrypt(defaultSChannel))
             key.SetValue("aot", WARegistry.Encrypt("1"))
@@ -1149,14 +1166,14 @@ Public Class frmRadio
             WARegistry.CreateExpirySetting("Radion", Now.Date, 30)
 
             WARegistry.CreatePermanentKey("WA", "Radion", WARegistry.XML_File)
-            key = Registry.LocalMachine.OpenSubKey("Software\\WA\\Radion", True)
+            key = Registry.LocalMachine.OpenSubKey("Software\WA\Radion", True)
 
-            key.SetValue("InstallPath", WARegistry.Encrypt(Application.StartupPath & "\" & Me.ProductName & ".exe"))
+            key.SetValue("InstallPath", WARegistry.Encrypt(Application.StartupPath & "/" & Me.ProductName & ".exe"))
             key.SetValue("lch", WARegistry.Encrypt(defaultChannel))
             key.SetValue("sch", WARegistry.Encrypt(defaultSChannel))
             key.SetValue("aot", WARegistry.Encrypt("1"))
             key.SetValue("v", WARegistry.Encrypt("20"))
-            WARegistry.addNewNode("InstallPath", WARegistry.Encrypt(Application.StartupPath & "\" & Me.ProductName & ".exe"))
+            WARegistry.addNewNode("InstallPath", WARegistry.Encrypt(Application.StartupPath & "/" & Me.ProductName & ".exe"))
             WARegistry.addNewNode("lch", WARegistry.Encrypt(defaultChannel))
             WARegistry.addNewNode("sch", WARegistry.Encrypt(defaultSChannel))
             WARegistry.addNewNode("v", WARegistry.Encrypt("20"))

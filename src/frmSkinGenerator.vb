@@ -2,8 +2,8 @@ Public Class frmSkinGenerator
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         ' Each skin gets its own folder named after it, e.g. "Blue" gives
-        ' StartupPath\skins\Blue\Blue.xml.
-        Dim fName As String = Application.StartupPath & "\skins\" & Me.txtSName.Text & "\" & Me.txtSName.Text & ".xml"
+        ' StartupPath/skins/Blue/Blue.xml.
+        Dim fName As String = Application.StartupPath & "/skins/" & Me.txtSName.Text & "/" & Me.txtSName.Text & ".xml"
         ' Only a True result shows a message; False shows nothing here.
         If writeSkinToXml(fName, Me.txtSName.Text, Me.txtURL.Text, Me.txtVolTotImg.Text, Me.txtVolImgPre.Text, Me.txtOffImg.Text, Me.txtOnImg.Text, Me.txtPanelImg.Text, frmRadio) = True Then
             MsgBox("Skin file has been created successfully!!", MsgBoxStyle.Information)

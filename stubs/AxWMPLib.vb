@@ -1,0 +1,165 @@
+' Stand-in for the Windows Media Player ActiveX control (AxWMPLib / WMPLib), a Windows COM control
+' that no package serves. It holds only the members that frmRadio calls and plays nothing aloud:
+' each URL, volume, mute, play and close is written as one line to standard output.
+Namespace WMPLib
+
+    Public Class PlayerSettings
+        Public autoStart As Boolean
+        Private _volume As Integer
+        Private _mute As Boolean
+
+        Public Property volume() As Integer
+            Get
+                Return _volume
+            End Get
+            Set(ByVal value As Integer)
+                _volume = value
+                Console.WriteLine("player: volume " & value)
+            End Set
+        End Property
+
+        Public Property mute() As Boolean
+            Get
+                Return _mute
+            End Get
+            Set(ByVal value As Boolean)
+                _mute = value
+                Console.WriteLine("player: mute " & value)
+            End Set
+        End Property
+    End Class
+
+    Public Class PlayerNetwork
+        Public bufferingCount As Integer
+    End Class
+
+    Public Class PlayerControls
+        Private player As AxWMPLib.AxWindowsMediaPlayer
+
+        Public Sub New(ByVal owner As AxWMPLib.AxWindowsMediaPlayer)
+            player = owner
+        End Sub
+
+        ''' <summary>
+        ''' Plays when the player holds a URL (playState 3); with none it stays as it is.
+        ''' </summary>
+        Public Sub play()
+            Console.WriteLine("player: play")
+            If (player.URL <> "") Then
+                player.setPlayState(3)
+            End If
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace AxWMPLib
+
+    Public Class _WMPOCXEvents_OpenStateChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_PlayStateChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_AudioLanguageChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_BufferingEvent
+    End Class
+    Public Class _WMPOCXEvents_CurrentItemChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_CurrentMediaItemAvailableEvent
+    End Class
+    Public Class _WMPOCXEvents_CurrentPlaylistChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_MediaChangeEvent
+    End Class
+    Public Class _WMPOCXEvents_PlaylistChangeEvent
+    End Class
+
+    Public Class AxWindowsMediaPlayer
+        Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
+
+        Public OcxState As AxHost.State
+        Public ReadOnly settings As New WMPLib.PlayerSettings
+        Public ReadOnly network As New WMPLib.PlayerNetwork
+        Public ReadOnly Ctlcontrols As WMPLib.PlayerControls
+        Private _url As String = ""
+        Private _playState As Integer = 0 ' 0 undefined, 1 stopped, 3 playing, 10 ready
+        Private ReadOnly uiThread As Threading.Thread = Threading.Thread.CurrentThread
+
+        Public Event OpenStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_OpenStateChangeEvent)
+        Public Event PlayStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_PlayStateChangeEvent)
+        Public Event AudioLanguageChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_AudioLanguageChangeEvent)
+        Public Event Buffering(ByVal sender As Object, ByVal e As _WMPOCXEvents_BufferingEvent)
+        Public Event CurrentItemChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_CurrentItemChangeEvent)
+        Public Event CurrentMediaItemAvailable(ByVal sender As Object, ByVal e As _WMPOCXEvents_CurrentMediaItemAvailableEvent)
+        Public Event CurrentPlaylistChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_CurrentPlaylistChangeEvent)
+        Public Event MediaChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_MediaChangeEvent)
+        Public Event PlaylistChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_PlaylistChangeEvent)
+        Public Event StatusChange As EventHandler
+
+        Public Sub New()
+            Ctlcontrols = New WMPLib.PlayerControls(Me)
+        End Sub
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
+
+        ''' <summary>
+        ''' An ActiveX verb (5 is OLEIVERB_UIACTIVATE); there is nothing to activate here.
+        ''' </summary>
+        Public Sub DoVerb(ByVal verb As Integer)
+        End Sub
+
+        ''' <summary>
+        ''' A new URL is opened and ready (playState 10), but not played until play().
+        ''' </summary>
+        Public Property URL() As String
+            Get
+                Return _url
+            End Get
+            Set(ByVal value As String)
+                Console.WriteLine("player: URL " & value)
+                If (value <> _url) Then
+                    _url = value
+                    setPlayState(10)
+                End If
+            End Set
+        End Property
+
+        Public ReadOnly Property playState() As Integer
+            Get
+                Return _playState
+            End Get
+        End Property
+
+        Public Sub close()
+            Console.WriteLine("player: close")
+            setPlayState(1)
+        End Sub
+
+        ''' <summary>
+        ''' Raises PlayStateChange and StatusChange on the thread that made the control, as the COM
+        ''' control does. (Mono's InvokeRequired answers False while the form's handle is being made,
+        ''' which is when its Load runs, so the thread is compared here.)
+        ''' </summary>
+        Friend Sub setPlayState(ByVal state As Integer)
+            If (state = _playState) Then Return
+            _playState = state
+            Dim owner As Control = If(TopLevelControl, Me)
+            If (Threading.Thread.CurrentThread IsNot uiThread AndAlso owner.IsHandleCreated) Then
+                owner.BeginInvoke(New Action(AddressOf raiseStateEvents))
+            Else
+                raiseStateEvents()
+            End If
+        End Sub
+
+        Private Sub raiseStateEvents()
+            RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent)
+            RaiseEvent StatusChange(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+End Namespace
