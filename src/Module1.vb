@@ -23,13 +23,14 @@ Module Module1
     Public Function writeSkinToXml(ByVal fileName As String, ByVal skinName As String, ByVal url As String, ByVal totVolImg As String, ByVal volImgP As String, ByVal offImg As String, ByVal onImg As String, ByVal panelImg As String, ByVal skinForm As Form) As Boolean
         Dim file As StreamWriter
         Try
-            permanentFileS = New FileStream(fileName, FileMode.Create, FileAccess.Write)
+            ' The document is shared with readSkin and earlier saves, so it starts empty.
+            skinFile.RemoveAll()
             xmlRoot = skinFile.CreateNode(XmlNodeType.Element, Nothing, "skins", Nothing)
             skinFile.AppendChild(xmlRoot)
             Dim newSkinNode, newSubNode As XmlNode
             ' skinName becomes an element name, so it must be a valid XML name, or the save
             ' returns False.
-            newSkinNode = addNewNode(skinName, xmlRoot)
+            newSkinNode = xmlRoot.AppendChild(skinFile.CreateElement(skinName))
             addNewNode("url", newSkinNode).InnerText = url
             addNewNode("volTotImage", newSkinNode).InnerText = totVolImg
             addNewNode("volImagePrefix", newSkinNode).InnerText = volImgP
@@ -56,6 +57,7 @@ Module Module1
                 Next
             Next
 
+            permanentFileS = New FileStream(fileName, FileMode.Create, FileAccess.Write)
             file = New StreamWriter(permanentFileS)
             file.Write(skinFile.InnerXml)
             Return True

@@ -116,8 +116,9 @@ Public Class frmRadio
         lblBody.Visible = False
         wmPlayer.settings.autoStart = False
 
-        ' Each argument is matched whole: "s" starts with the stored start channel, and "pref"
-        ' opens only the preferences. The If lets through every non-empty argument.
+        ' Each argument is matched whole: "s" starts with the stored start channel, "pref"
+        ' opens only the preferences, and "skin" only the skin file generator. The If lets
+        ' through every non-empty argument.
         For Each CommandLine As String In My.Application.CommandLineArgs
             Dim pos As Int32 = CommandLine.IndexOf("=")
             If ((pos > 0) Or (CommandLine.Length > 0)) Then
@@ -126,6 +127,9 @@ Public Class frmRadio
                         startUp = True
                     Case "pref"
                         showPref = True
+                    Case "skin"
+                        frmSkinGenerator.ShowDialog(Me)
+                        End
                 End Select
             End If
         Next
