@@ -5,16 +5,23 @@ Namespace WMPLib
 
     Public Class PlayerSettings
         Public autoStart As Boolean
+        Private player As AxWMPLib.AxWindowsMediaPlayer
         Private _volume As Integer
         Private _mute As Boolean
+
+        Public Sub New(ByVal owner As AxWMPLib.AxWindowsMediaPlayer)
+            player = owner
+        End Sub
 
         Public Property volume() As Integer
             Get
                 Return _volume
             End Get
             Set(ByVal value As Integer)
-                _volume = value
-                Console.WriteLine("player: volume " & value)
+                player.onOwnThread(Sub()
+                                       _volume = value
+                                       Console.WriteLine("player: volume " & value)
+                                   End Sub)
             End Set
         End Property
 
@@ -23,8 +30,10 @@ Namespace WMPLib
                 Return _mute
             End Get
             Set(ByVal value As Boolean)
-                _mute = value
-                Console.WriteLine("player: mute " & value)
+                player.onOwnThread(Sub()
+                                       _mute = value
+                                       Console.WriteLine("player: mute " & value)
+                                   End Sub)
             End Set
         End Property
     End Class
@@ -44,10 +53,12 @@ Namespace WMPLib
         ''' Plays when the player holds a URL (playState 3); with none it stays as it is.
         ''' </summary>
         Public Sub play()
-            Console.WriteLine("player: play")
-            If (player.URL <> "") Then
-                player.setPlayState(3)
-            End If
+            player.onOwnThread(Sub()
+                                   Console.WriteLine("player: play")
+                                   If (player.URL <> "") Then
+                                       player.setPlayState(3)
+                                   End If
+                               End Sub)
         End Sub
     End Class
 
@@ -79,7 +90,7 @@ Namespace AxWMPLib
         Implements System.ComponentModel.ISupportInitialize
 
         Public OcxState As AxHost.State
-        Public ReadOnly settings As New WMPLib.PlayerSettings
+        Public ReadOnly settings As WMPLib.PlayerSettings
         Public ReadOnly network As New WMPLib.PlayerNetwork
         Public ReadOnly Ctlcontrols As WMPLib.PlayerControls
         Private _url As String = ""
@@ -98,6 +109,7 @@ Namespace AxWMPLib
         Public Event StatusChange As EventHandler
 
         Public Sub New()
+            settings = New WMPLib.PlayerSettings(Me)
             Ctlcontrols = New WMPLib.PlayerControls(Me)
         End Sub
 
@@ -121,11 +133,13 @@ Namespace AxWMPLib
                 Return _url
             End Get
             Set(ByVal value As String)
-                Console.WriteLine("player: URL " & value)
-                If (value <> _url) Then
-                    _url = value
-                    setPlayState(10)
-                End If
+                onOwnThread(Sub()
+                                Console.WriteLine("player: URL " & value)
+                                If (value <> _url) Then
+                                    _url = value
+                                    setPlayState(10)
+                                End If
+                            End Sub)
             End Set
         End Property
 
@@ -136,29 +150,33 @@ Namespace AxWMPLib
         End Property
 
         Public Sub close()
-            Console.WriteLine("player: close")
-            setPlayState(1)
+            onOwnThread(Sub()
+                            Console.WriteLine("player: close")
+                            setPlayState(1)
+                        End Sub)
         End Sub
 
         ''' <summary>
-        ''' Raises PlayStateChange and StatusChange on the thread that made the control, as the COM
-        ''' control does. (Mono's InvokeRequired answers False while the form's handle is being made,
-        ''' which is when its Load runs, so the thread is compared here.)
+        ''' Runs a call from another thread on the thread that made the control, and waits for it, as
+        ''' COM does for a control of a single-threaded apartment; so the events come on that thread.
+        ''' (Control.Invoke can't serve: Mono answers InvokeRequired with False while the form's
+        ''' window is being made, which is when its Load runs.)
         ''' </summary>
-        Friend Sub setPlayState(ByVal state As Integer)
-            If (state = _playState) Then Return
-            _playState = state
+        Friend Sub onOwnThread(ByVal work As Action)
             Dim owner As Control = If(TopLevelControl, Me)
-            If (Threading.Thread.CurrentThread IsNot uiThread AndAlso owner.IsHandleCreated) Then
-                owner.BeginInvoke(New Action(AddressOf raiseStateEvents))
+            If (Threading.Thread.CurrentThread Is uiThread Or Not owner.IsHandleCreated) Then
+                work()
             Else
-                raiseStateEvents()
+                owner.EndInvoke(owner.BeginInvoke(work))
             End If
         End Sub
 
-        Private Sub raiseStateEvents()
-            RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent)
-            RaiseEvent StatusChange(Me, EventArgs.Empty)
+        Friend Sub setPlayState(ByVal state As Integer)
+            If (state <> _playState) Then
+                _playState = state
+                RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent)
+                RaiseEvent StatusChange(Me, EventArgs.Empty)
+            End If
         End Sub
     End Class
 

@@ -51,14 +51,14 @@ Module Child
     Function RanInChild(ByVal test As Object, <CallerMemberName> Optional ByVal name As String = "") As Boolean
         If (inChild) Then Return False
         newRegistry()
-        Dim output As String = Nothing
-        runProgram(New Uri(GetType(Child).Assembly.CodeBase).LocalPath, test.GetType().Name & "." & name, Nothing, output)
+        Dim output As String = runProgram(New Uri(GetType(Child).Assembly.CodeBase).LocalPath, test.GetType().Name & "." & name, Nothing)
         ' Mono's Windows Forms may crash in a finalizer at the exit, after the test.
         Assert.True(output.Contains(passed) And Not output.Contains("the program did not end"), output)
         Return True
     End Function
 
     Private Sub newRegistry()
+        If (registryRoot IsNot Nothing) Then Directory.Delete(registryRoot, True)
         registryRoot = Path.Combine(Path.GetTempPath(), "radion-test-" & Guid.NewGuid().ToString("N"))
         FileIO.FileSystem.CopyDirectory("/etc/mono", Path.Combine(registryRoot, "mono"))
         Directory.Delete(Path.Combine(registryRoot, "mono/registry"), True)
@@ -66,17 +66,15 @@ Module Child
         Directory.CreateDirectory(Path.Combine(registryRoot, "home"))
     End Sub
 
+    Function runRadionExe(ByVal args As String, ByVal untilLine As String) As String
+        Return runProgram(Path.Combine(Path.GetDirectoryName(New Uri(GetType(Child).Assembly.CodeBase).LocalPath), "Radion.exe"), args, untilLine)
+    End Function
+
     ''' <summary>
     ''' Runs a program under Mono on this test's registry and returns what it wrote. With untilLine
     ''' it stops the program once that line shows; otherwise it waits up to a minute for its end.
     ''' </summary>
-    Function runRadionExe(ByVal args As String, ByVal untilLine As String) As String
-        Dim output As String = Nothing
-        runProgram(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Child).Assembly.CodeBase).LocalPath), "Radion.exe"), args, untilLine, output)
-        Return output
-    End Function
-
-    Function runProgram(ByVal program As String, ByVal args As String, ByVal untilLine As String, ByRef output As String) As Integer
+    Private Function runProgram(ByVal program As String, ByVal args As String, ByVal untilLine As String) As String
         Dim info As New ProcessStartInfo("mono", """" & program & """ " & args)
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
@@ -108,9 +106,8 @@ Module Child
             If (Not proc.HasExited) Then proc.Kill()
             proc.WaitForExit()
             SyncLock lines
-                output = lines.ToString()
+                Return lines.ToString()
             End SyncLock
-            Return proc.ExitCode
         End Using
     End Function
 
