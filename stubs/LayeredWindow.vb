@@ -1,15 +1,12 @@
 ' Stand-in for the user32 and gdi32 calls that frmRadio.createSkin makes to draw its layered
 ' window; Windows DLLs can't be had here. A device context is a number, a memory DC remembers the
 ' bitmap selected into it, and UpdateLayeredWindow shows that bitmap as the window's picture.
-Imports System.Runtime.InteropServices
-
 Module LayeredWindow
 
     Public Const AC_SRC_OVER As Byte = &H0
     Public Const AC_SRC_ALPHA As Byte = &H1
     Public Const ULW_ALPHA As Integer = &H2
 
-    <StructLayout(LayoutKind.Sequential)> _
     Public Structure WSize
         Public cx As Integer
         Public cy As Integer
@@ -19,7 +16,6 @@ Module LayeredWindow
         End Sub
     End Structure
 
-    <StructLayout(LayoutKind.Sequential)> _
     Public Structure WPoint
         Public x As Integer
         Public y As Integer
@@ -29,7 +25,6 @@ Module LayeredWindow
         End Sub
     End Structure
 
-    <StructLayout(LayoutKind.Sequential, Pack:=1)> _
     Public Structure BLENDFUNCTION
         Public BlendOp As Byte
         Public BlendFlags As Byte
