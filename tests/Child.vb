@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Runtime.CompilerServices
 Imports System.Threading
-Imports Microsoft.Win32
 
 ' Radion finds its skins beside the program that runs it (Application.StartupPath), and the test
 ' host runs from the SDK. So each test runs again in a child process of this program, started from
@@ -216,7 +215,7 @@ Module Child
     End Function
 
     Function machineValue(ByVal key As String, ByVal name As String) As String
-        Return WARegistry.Decrypt(Registry.LocalMachine.OpenSubKey(key).GetValue(name))
+        Return WARegistry.Decrypt(WARegistry.getKeyValue(key, name))
     End Function
 
 End Module

@@ -35,7 +35,7 @@ Public Class ControlTests
         press(radio, radio.lblVolI)
         Assert.Equal(30, onUI(radio, Function() radio.wmPlayer.settings.volume))
         Assert.Equal(3, barStep(radio))
-        Assert.Equal("30", machineValue("Software\Radion", "v"))
+        Assert.Equal("30", machineValue("Radion", "v"))
         press(radio, radio.lblOnOff)
         press(radio, radio.lblOnOff)
         Assert.Equal(30, onUI(radio, Function() radio.wmPlayer.settings.volume))
@@ -46,13 +46,13 @@ Public Class ControlTests
         Next
         Assert.Equal(100, onUI(radio, Function() radio.wmPlayer.settings.volume))
         Assert.Equal(10, barStep(radio))
-        Assert.Equal("100", machineValue("Software\Radion", "v"))
+        Assert.Equal("100", machineValue("Radion", "v"))
         For i As Integer = 1 To 11
             press(radio, radio.lblVolD)
         Next
         Assert.Equal(0, onUI(radio, Function() radio.wmPlayer.settings.volume))
         Assert.Equal(0, barStep(radio))
-        Assert.Equal("0", machineValue("Software\Radion", "v"))
+        Assert.Equal("0", machineValue("Radion", "v"))
     End Sub
 
     <Fact>

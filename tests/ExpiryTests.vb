@@ -14,10 +14,10 @@ Public Class ExpiryTests
         Assert.False(trial.productExpired())
         startTrialDaysAgo(29)
         Assert.False(trial.productExpired())
-        Assert.Equal("30", machineValue("Software\Radion", "P"))
+        Assert.Equal("30", machineValue("Radion", "P"))
         startTrialDaysAgo(30)
         Assert.True(trial.productExpired())
-        Assert.Equal("0", machineValue("Software\Radion", "P"))
+        Assert.Equal("0", machineValue("Radion", "P"))
         startTrialDaysAgo(0) ' the period stays over
         Assert.True(trial.productExpired())
     End Sub

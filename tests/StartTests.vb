@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 Public Class StartTests
 
     <Fact>
@@ -7,7 +5,7 @@ Public Class StartTests
         If (RanInChild(Me)) Then Return
         Dim radio As frmRadio = startRadion()
 
-        For Each key As String In {"Software\Radion", "Software\WA\Radion"}
+        For Each key As String In {"Radion", "WA\Radion"}
             Assert.Equal("30", machineValue(key, "P"))
             Assert.Equal("Not Registered", machineValue(key, "t2"))
             Assert.Equal(Now.Date, CDate(machineValue(key, "t1")))
