@@ -154,14 +154,27 @@ Module Child
     Function openForm(ByVal typeName As String) As Form
         Dim found As Form = Nothing
         waitUntil(Function()
-                      Try
-                          found = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible AndAlso f.InvokeRequired)
-                      Catch ex As InvalidOperationException
-                      End Try
+                      found = shownForm(typeName)
                       Return found IsNot Nothing
                   End Function)
         Return found
     End Function
+
+    Function shownForm(ByVal typeName As String) As Form
+        Try
+            Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible AndAlso f.InvokeRequired)
+        Catch ex As InvalidOperationException ' the forms changed while they were read
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Closes a dialog of the radio's and waits until it is gone.
+    ''' </summary>
+    Sub closeDialog(ByVal dialog As Form)
+        later(dialog, Sub() dialog.Close())
+        waitUntil(Function() dialog.IsDisposed Or Not dialog.Visible)
+    End Sub
 
     ''' <summary>
     ''' Does the work on the form's thread without waiting for it, for work that opens a dialog.

@@ -42,14 +42,13 @@ Public Class ExpiryTests
         later(expired, Sub() expired.OKButton.PerformClick())
         Dim message As Form = openForm("MessageBoxForm")
         Assert.Equal("Purchase Radion", message.Text)
-        later(message, Sub() message.Close())
+        closeDialog(message)
         waitUntil(Function() expired.IsDisposed Or Not expired.Visible)
 
         ' Preferences ...
         later(radio, Sub() radio.mnuPref.PerformClick())
         expired = openForm("ExpiredDialog")
-        later(expired, Sub() expired.Close())
-        waitUntil(Function() expired.IsDisposed Or Not expired.Visible)
+        closeDialog(expired)
 
         ' The channel's tile in the panel, drawn with its OFF_ avatar.
         press(radio, radio.lblExpColP)
@@ -57,8 +56,7 @@ Public Class ExpiryTests
         Assert.Equal(&HFF808080, onUI(radio, Function() CType(radio.BackgroundImage, Bitmap).GetPixel(tile.Left + 5, tile.Top + 5).ToArgb()))
         raise(radio, tile, "OnClick", opensDialog:=True)
         expired = openForm("ExpiredDialog")
-        later(expired, Sub() expired.Close())
-        waitUntil(Function() expired.IsDisposed Or Not expired.Visible)
+        closeDialog(expired)
         Assert.Equal("http://localhost:8000/world", onUI(radio, Function() radio.wmPlayer.URL))
     End Sub
 

@@ -10,7 +10,7 @@ Public Class SkinFileTests
         Dim saving As IAsyncResult = generator.BeginInvoke(New Action(Sub() generator.btnSave.PerformClick()))
         Dim shown As Boolean = False
         waitUntil(Function()
-                      Dim message As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                      Dim message As Form = shownForm("MessageBoxForm")
                       If (message IsNot Nothing) Then
                           shown = True
                           message.BeginInvoke(New Action(AddressOf message.Close))
