@@ -23,6 +23,15 @@ Public Class ExpiryTests
     End Sub
 
     <Fact>
+    Public Sub ATrialThatStartsAfterTodayIsOver()
+        If (RanInChild(Me)) Then Return
+        Dim radio As frmRadio = startRadion()
+        startTrialDaysAgo(-3) ' the clock set back before the trial's start
+        Assert.True(New RegForm().productExpired())
+        Assert.Equal("0", machineValue("Radion", "P"))
+    End Sub
+
+    <Fact>
     Public Sub AfterTheTrialOnlyWorldOpensAndTheRestOfferToBuy()
         If (RanInChild(Me)) Then Return
         Dim radio As frmRadio = startRadion()
