@@ -1,7 +1,8 @@
 ' Stand-in for the Windows Media Player ActiveX control (AxWMPLib / WMPLib), a Windows COM control
 ' that no package serves. It holds only the members that frmRadio calls and plays nothing aloud:
-' each URL, volume, mute, play and close is written as one line to standard output.
-Namespace WMPLib
+' play() opens the stream with an HTTP request and reads only the answer's headers. Each URL,
+' volume, mute, play, close and the stream's opening is written as one line to standard output.
+Namespace Global.WMPLib
 
     Public Class PlayerSettings
         Public autoStart As Boolean
@@ -50,13 +51,14 @@ Namespace WMPLib
         End Sub
 
         ''' <summary>
-        ''' Plays when the player holds a URL (playState 3); with none it stays as it is.
+        ''' Opens the stream when the player holds a URL and is not playing it yet; with none it
+        ''' stays as it is.
         ''' </summary>
         Public Sub play()
             player.onOwnThread(Sub()
                                    Console.WriteLine("player: play")
-                                   If (player.URL <> "") Then
-                                       player.setPlayState(3)
+                                   If (player.URL <> "" And player.playState <> 3) Then
+                                       player.open()
                                    End If
                                End Sub)
         End Sub
@@ -64,7 +66,7 @@ Namespace WMPLib
 
 End Namespace
 
-Namespace AxWMPLib
+Namespace Global.AxWMPLib
 
     Public Class _WMPOCXEvents_OpenStateChangeEvent
     End Class
@@ -94,7 +96,8 @@ Namespace AxWMPLib
         Public ReadOnly network As New WMPLib.PlayerNetwork
         Public ReadOnly Ctlcontrols As WMPLib.PlayerControls
         Private _url As String = ""
-        Private _playState As Integer = 0 ' 0 undefined, 1 stopped, 3 playing, 10 ready
+        Private _playState As Integer = 0 ' 0 undefined, 1 stopped, 3 playing, 9 transitioning, 10 ready
+        Private opening As Integer ' counts the streams opened; only the latest one's answer counts
         Private ReadOnly uiThread As Threading.Thread = Threading.Thread.CurrentThread
 
         Public Event OpenStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_OpenStateChangeEvent)
@@ -137,6 +140,7 @@ Namespace AxWMPLib
                                 Console.WriteLine("player: URL " & value)
                                 If (value <> _url) Then
                                     _url = value
+                                    opening += 1
                                     setPlayState(10)
                                 End If
                             End Sub)
@@ -152,6 +156,7 @@ Namespace AxWMPLib
         Public Sub close()
             onOwnThread(Sub()
                             Console.WriteLine("player: close")
+                            opening += 1
                             setPlayState(1)
                         End Sub)
         End Sub
@@ -169,6 +174,42 @@ Namespace AxWMPLib
             Else
                 owner.EndInvoke(owner.BeginInvoke(work))
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Transitioning (playState 9) while a request to the URL runs in the background; playing (3)
+        ''' once the station answers with success, or ready (10) when it can't be reached or refuses.
+        ''' The answer comes on the control's thread, and counts only if no URL, play() or close()
+        ''' came after.
+        ''' </summary>
+        Friend Sub open()
+            opening += 1
+            Dim request As Integer = opening
+            Dim stream As String = _url
+            setPlayState(9)
+            Dim worker As New Threading.Thread(Sub()
+                                                   Dim state As Integer = 3
+                                                   Dim outcome As String = "playing " & stream
+                                                   Try
+                                                       Dim web As Net.WebRequest = Net.WebRequest.Create(stream)
+                                                       web.GetResponse()
+                                                       web.Abort() ' the headers are enough; the body is not read
+                                                   Catch ex As Exception
+                                                       state = 10
+                                                       outcome = "could not open the stream " & stream & ": " & ex.Message
+                                                   End Try
+                                                   Try
+                                                       onOwnThread(Sub()
+                                                                       If (request = opening) Then
+                                                                           Console.WriteLine("player: " & outcome)
+                                                                           setPlayState(state)
+                                                                       End If
+                                                                   End Sub)
+                                                   Catch ex As Exception ' the radio has closed
+                                                   End Try
+                                               End Sub)
+            worker.IsBackground = True
+            worker.Start()
         End Sub
 
         Friend Sub setPlayState(ByVal state As Integer)

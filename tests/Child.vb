@@ -16,6 +16,7 @@ Module Child
     Private appThread As Thread
     Private runs As New Concurrent.BlockingCollection(Of String())
     Private runEnded As New AutoResetEvent(False)
+    Private stations As Net.HttpListener
 
     Function Main(ByVal args() As String) As Integer
         inChild = True
@@ -137,9 +138,27 @@ Module Child
     End Sub
 
     ''' <summary>
-    ''' Starts Radion and returns the radio once it is shown and playing.
+    ''' Answers the channels' streams (http://localhost:8000/NAME) with success, as their stations do.
+    ''' </summary>
+    Sub answerStations()
+        If (stations IsNot Nothing) Then Return
+        stations = New Net.HttpListener
+        stations.Prefixes.Add("http://localhost:8000/")
+        stations.Start()
+        Dim answering As New Thread(Sub()
+                                        While True
+                                            stations.GetContext().Response.Close()
+                                        End While
+                                    End Sub)
+        answering.IsBackground = True
+        answering.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Starts Radion, with its stations answering, and returns the radio once it is shown and playing.
     ''' </summary>
     Function startRadion(ParamArray args() As String) As frmRadio
+        answerStations()
         runRadion(args)
         Dim radio As frmRadio = openForm("frmRadio")
         waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 3))

@@ -112,14 +112,22 @@ Public Class ControlTests
     End Sub
 
     <Fact>
-    Public Sub ConnectingShowsUnderTheRadioWhileThePlayerIsNotPlaying()
+    Public Sub ConnectingShowsUnderTheRadioUntilItsStationAnswers()
         If (RanInChild(Me)) Then Return
-        Dim radio As frmRadio = startRadion()
-        onUI(radio, Sub() radio.wmPlayer.close()) ' the stream stops
+        runRadion() ' nothing answers the channel's stream
+        Dim radio As frmRadio = openForm("frmRadio")
         Dim connecting As Form = openForm("SplashScreen1")
-        onUI(radio, Sub() Assert.Equal(radio.Top + Math.Abs(radio.lblExpColP.Top - radio.lblExpColP.Height) + 20, connecting.Top))
-        onUI(radio, Sub() radio.wmPlayer.Ctlcontrols.play())
+        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 10)) ' could not open it
+        onUI(radio, Sub()
+                        Assert.True(connecting.Visible)
+                        Assert.Equal(radio.Top + Math.Abs(radio.lblExpColP.Top - radio.lblExpColP.Height) + 20, connecting.Top)
+                    End Sub)
+        answerStations()
+        press(radio, radio.lblOnOff)
         Assert.True(connecting.IsDisposed)
+        press(radio, radio.lblOnOff)
+        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 3))
+        Assert.Null(onUI(radio, Function() shownForm("SplashScreen1")))
     End Sub
 
     <Fact>
