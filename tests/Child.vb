@@ -161,9 +161,17 @@ Module Child
         answerStations()
         runRadion(args)
         Dim radio As frmRadio = openForm("frmRadio")
-        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 3))
+        waitForPlaying(radio)
         Return radio
     End Function
+
+    ''' <summary>
+    ''' Waits until the player plays its stream, or that channel's. (A test that ends while the
+    ''' player opens a stream may leave Mono's exit stalled for some 40 seconds.)
+    ''' </summary>
+    Sub waitForPlaying(ByVal radio As frmRadio, Optional ByVal channel As String = "")
+        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 3 And radio.wmPlayer.URL.EndsWith(channel)))
+    End Sub
 
     ''' <summary>
     ''' Waits for a shown form of that type (a form of Radion's, or "MessageBoxForm") and returns it

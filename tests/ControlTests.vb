@@ -69,6 +69,7 @@ Public Class ControlTests
                     End Sub)
         raise(radio, world, "OnClick")
         Assert.Equal(worldOn, bodyColour(radio))
+        waitForPlaying(radio, "world")
         onUI(radio, Sub()
                         Assert.Equal("http://localhost:8000/world", radio.wmPlayer.URL)
                         Assert.False(radio.isPanelOn Or world.Visible)
@@ -87,6 +88,7 @@ Public Class ControlTests
         Assert.True(onUI(radio, Function() radio.cmPop.Visible))
         onUI(radio, Sub() radio.mnuSkins.DropDownItems("mnuworld").PerformClick())
         Assert.Equal(worldOn, bodyColour(radio))
+        waitForPlaying(radio, "world")
         onUI(radio, Sub()
                         Assert.Equal("http://localhost:8000/world", radio.wmPlayer.URL)
                         Assert.Equal(SystemColors.GrayText, radio.mnuSkins.DropDownItems("mnuworld").ForeColor)
@@ -126,7 +128,7 @@ Public Class ControlTests
         press(radio, radio.lblOnOff)
         Assert.True(connecting.IsDisposed)
         press(radio, radio.lblOnOff)
-        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 3))
+        waitForPlaying(radio)
         Assert.Null(onUI(radio, Function() shownForm("SplashScreen1")))
     End Sub
 

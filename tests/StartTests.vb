@@ -32,6 +32,7 @@ Public Class StartTests
         End If
         Dim radio As frmRadio = startRadion()
         onUI(radio, Sub() radio.mnuSkins.DropDownItems("mnuworld").PerformClick())
+        waitForPlaying(radio, "world")
         endsTheProgram(Sub() later(radio, Sub() radio.menuClose.PerformClick()))
     End Sub
 
