@@ -119,7 +119,11 @@ Public Class ControlTests
         runRadion() ' nothing answers the channel's stream
         Dim radio As frmRadio = openForm("frmRadio")
         Dim connecting As Form = openForm("SplashScreen1")
-        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 10)) ' could not open it
+        ' The player is ready (10) as it gets the URL, for an instant, and again once it could not
+        ' open the stream.
+        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 10))
+        Threading.Thread.Sleep(1000)
+        waitUntil(Function() onUI(radio, Function() radio.wmPlayer.playState = 10))
         onUI(radio, Sub()
                         Assert.True(connecting.Visible)
                         Assert.Equal(radio.Top + Math.Abs(radio.lblExpColP.Top - radio.lblExpColP.Height) + 20, connecting.Top)
