@@ -130,10 +130,17 @@ Module Child
     End Sub
 
     ''' <summary>
-    ''' Closes the radio, which ends its My.Application run, and waits for that end.
+    ''' Closes the radio, which ends its My.Application run, and waits for that end. It closes once
+    ''' the radio is idle: Mono's DoEvents, which the player's event handlers call, would take the
+    ''' quit message that ends the run.
     ''' </summary>
     Sub closeRadion(ByVal radio As Form)
-        later(radio, Sub() radio.Close())
+        Dim closeWhenIdle As EventHandler = Nothing
+        closeWhenIdle = Sub()
+                            RemoveHandler Application.Idle, closeWhenIdle
+                            radio.Close()
+                        End Sub
+        later(radio, Sub() AddHandler Application.Idle, closeWhenIdle)
         Assert.True(runEnded.WaitOne(20000), "the radio did not close")
     End Sub
 
