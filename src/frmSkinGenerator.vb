@@ -11,19 +11,17 @@ Public Class frmSkinGenerator
     End Sub
 
     Private Sub btnOnImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOnImg.Click
-        ' All three browse buttons share dlgOF, so FileName carries over from the last pick.
-        Me.dlgOF.ShowDialog()
-        Me.txtOnImg.Text = Me.dlgOF.FileName
+        ' All three browse buttons share dlgOF, so FileName carries over from the last pick; a
+        ' cancelled dialog leaves the field as it was.
+        If Me.dlgOF.ShowDialog() = DialogResult.OK Then Me.txtOnImg.Text = Me.dlgOF.FileName
     End Sub
 
     Private Sub btnOffImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOffImg.Click
-        Me.dlgOF.ShowDialog()
-        Me.txtOffImg.Text = Me.dlgOF.FileName
+        If Me.dlgOF.ShowDialog() = DialogResult.OK Then Me.txtOffImg.Text = Me.dlgOF.FileName
     End Sub
 
     Private Sub btnPImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPImg.Click
-        Me.dlgOF.ShowDialog()
-        Me.txtPanelImg.Text = Me.dlgOF.FileName
+        If Me.dlgOF.ShowDialog() = DialogResult.OK Then Me.txtPanelImg.Text = Me.dlgOF.FileName
     End Sub
 
     Private Sub frmSkinGenerator_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
