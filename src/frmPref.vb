@@ -11,7 +11,8 @@ Public Class frmPref
 
     Private Sub frmPref_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         cmbSChannel.Items.Add(frmRadio.defaultSChannel)
-        cmbSChannel.Items.AddRange(frmRadio.skins)
+        ' A channel listed in the skins resource without its folder leaves an empty slot in skins.
+        cmbSChannel.Items.AddRange(Array.FindAll(frmRadio.skins, Function(skin) skin IsNot Nothing))
         cmbSChannel.SelectedItem = WARegistry.Decrypt(regKey.GetValue("sch"))
         chkAOT.Checked = (WARegistry.Decrypt(regKey.GetValue("aot")) = "1")
         chkStartUp.Checked = (startUpKey.GetValue("Radion") IsNot Nothing)
