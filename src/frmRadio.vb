@@ -831,9 +831,9 @@ Public Class frmRadio
     Public Sub showPanelLbl(ByVal vis As Boolean)
 
         For i As Integer = 0 To skins.Length - 1
-            Dim label As Control = Controls.Item("lbl" & skins(i).ToLower)
-
             Try
+                Dim label As Control = Controls.Item("lbl" & skins(i).ToLower)
+
                 If (label IsNot Nothing) Then
                     label.Visible = vis
                 End If
