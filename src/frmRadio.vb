@@ -293,7 +293,7 @@ Public Class frmRadio
                     connectingForm.Dispose()
                     connectingForm = Nothing
                 End If
-                setUrl(Not isOn)
+                setUrl(isOn)
             End If
 
             currentSkin = skinName
