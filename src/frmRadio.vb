@@ -1107,7 +1107,7 @@ Public Class frmRadio
 
         ' Leaves a 10-pixel margin from the right and top of the working area, measured by the
         ' background width.
-        Left = rect.Width - backImage.Width - 10
+        Left = rect.Right - backImage.Width - 10
         Top = rect.Top + 10
 
     End Sub
