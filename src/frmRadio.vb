@@ -552,6 +552,7 @@ Public Class frmRadio
             valIn = Math.Abs(valIn - val)
 
             g.DrawImage(bmp, ctrl.Left - valOut, ctrl.Top - valIn, bmp.Width, bmp.Height)
+            g.Dispose()
 
             backImage = newImg
         Catch ex As Exception
@@ -631,6 +632,8 @@ Public Class frmRadio
                     lbl.Height = labelH - 3
                     lbl.Visible = Not isPanelOn
                     g.DrawImage(skinPanel, posX, lbl.Top)
+                    skinPanel.Dispose()
+                    avatar_img.Dispose()
 
                     posX = posX + squareW + offsetW
 
@@ -639,6 +642,7 @@ Public Class frmRadio
 
                 End Try
             Next
+            g.Dispose()
             backImage = newImg
         Catch ex As Exception
 
