@@ -112,7 +112,7 @@ Public Class frmRadio
         initRadio()
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmRadio_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         lblBody.Visible = False
         wmPlayer.settings.autoStart = False
 
@@ -202,9 +202,9 @@ Public Class frmRadio
                 ' ReleaseCapture drops the capture taken by the mouse-down. WM_NCLBUTTONDOWN with
                 ' HTCAPTION then makes Windows treat the press as a title-bar press, so the
                 ' borderless window can be dragged by the body or the volume bar.
-                Dim DummyVariable As Integer = SendMessage(Me.Handle.ToInt32, _
-                                                           WM_NCLBUTTONDOWN, _
-                                                           HTCAPTION, 0)
+                SendMessage(Me.Handle.ToInt32, _
+                            WM_NCLBUTTONDOWN, _
+                            HTCAPTION, 0)
             Catch ex As Exception
 
             End Try
