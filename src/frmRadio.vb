@@ -760,16 +760,16 @@ Public Class frmRadio
         Dim di As New IO.DirectoryInfo(Application.StartupPath & "/skins")
         Dim dirs() As IO.DirectoryInfo
 
-        Dim strArray As New XmlDocument
+        Dim skinsXml As New XmlDocument
 
         ' The skin list comes from the embedded skins resource. Each element named after a skin
         ' folder carries a 1-based "pos" attribute that sets its place in skins and in the menu.
-        strArray.InnerXml = My.Resources.skins
+        skinsXml.InnerXml = My.Resources.skins
 
         dirs = di.GetDirectories()
 
         ' skinFolder doubles as the name of the resource element that lists the skins.
-        Dim noOfSkins As Int32 = CInt(strArray.GetElementsByTagName(skinFolder)(0).ChildNodes.Count) - 1
+        Dim noOfSkins As Int32 = skinsXml.GetElementsByTagName(skinFolder)(0).ChildNodes.Count - 1
         ReDim skins(noOfSkins)
 
         ReDim mnu(dirs.Length - 1)
@@ -782,9 +782,9 @@ Public Class frmRadio
                 ' Only folders that appear as elements in the resource become channels. A folder
                 ' with no match is skipped, and a resource entry with no folder leaves its slot in
                 ' skins empty.
-                If strArray.GetElementsByTagName(dir.Name).Count > 0 Then
+                If skinsXml.GetElementsByTagName(dir.Name).Count > 0 Then
 
-                    If (CInt(strArray.GetElementsByTagName(dir.Name).Item(0).Attributes("pos").InnerText) = (count + 1)) Then
+                    If (CInt(skinsXml.GetElementsByTagName(dir.Name).Item(0).Attributes("pos").InnerText) = (count + 1)) Then
 
 
                         mnu(count) = New ToolStripMenuItem()
