@@ -387,21 +387,13 @@ Public Class frmRadio
     'This subroutine handles the Click event for all the channel selections
     'It applies the skin and greys out the selected channel in the menu
     Private Sub changeSkin(ByVal sender As Object, ByVal e As EventArgs)
-        Dim selected As Object
-        Try
-            ' A ToolStripMenuItem is not a Control, so for menu clicks this cast throws and the
-            ' Catch casts to ToolStripMenuItem instead. Panel labels pass the first cast.
-            selected = CType(sender, Control)
-        Catch ex As Exception
-            selected = CType(sender, ToolStripMenuItem)
-        End Try
-
-        skinName = selected.Tag
+        ' sender is a panel label or a menu item; both carry the skin name in Tag.
+        skinName = sender.Tag
         applySkin(skinName)
         For Each menuitem As ToolStripMenuItem In mnuSkins.DropDownItems
             ' Menu and panel Tags both hold the lower-cased skin name, so this greys the chosen
             ' channel whichever way it was picked.
-            If Not (menuitem.Tag = selected.Tag) Then
+            If Not (menuitem.Tag = sender.Tag) Then
                 menuitem.ForeColor = System.Drawing.SystemColors.ControlText
             Else
                 menuitem.ForeColor = System.Drawing.SystemColors.GrayText
@@ -415,17 +407,10 @@ Public Class frmRadio
     ''' isPanelOn. Only the two-argument form fits a Click handler.
     ''' </summary>
     Private Sub changeSkin(ByVal sender As Object)
-        Dim selected As Object
-        Try
-            selected = CType(sender, Control)
-        Catch ex As Exception
-            selected = CType(sender, ToolStripMenuItem)
-        End Try
-
-        skinName = selected.Tag
+        skinName = sender.Tag
         applySkin(skinName)
         For Each menuitem As ToolStripMenuItem In mnuSkins.DropDownItems
-            If Not (menuitem.Tag = selected.Tag) Then
+            If Not (menuitem.Tag = sender.Tag) Then
                 menuitem.ForeColor = System.Drawing.SystemColors.ControlText
             Else
                 menuitem.ForeColor = System.Drawing.SystemColors.GrayText
