@@ -516,27 +516,27 @@ Public Class frmRadio
             g.DrawImage(backImage, lblBody.Left, lblBody.Top, backImage.Width, backImage.Height)
 
             Dim val As Decimal
-            Dim valOut As Decimal
-            Dim valIn As Decimal
+            Dim offsetX As Decimal
+            Dim offsetY As Decimal
 
             ' Half the size difference between the volume image and lblVol on each axis. Example:
-            ' a 33x74 image over the 29x70 label gives valOut 2 and valIn 2, and val = Floor(2 /
-            ' 2) = 1. The image is then drawn 1 pixel up and left of the label.
-            valOut = Math.Ceiling(Math.Abs(bmp.Width - ctrl.Width) / 2)
-            valIn = Math.Floor(Math.Abs(bmp.Height - ctrl.Height) / 2)
+            ' a 33x74 image over the 29x70 label gives offsetX 2 and offsetY 2, and
+            ' val = Floor(2 / 2) = 1. The image is then drawn 1 pixel up and left of the label.
+            offsetX = Math.Ceiling(Math.Abs(bmp.Width - ctrl.Width) / 2)
+            offsetY = Math.Floor(Math.Abs(bmp.Height - ctrl.Height) / 2)
 
-            If (valOut <> 0 And valIn <> 0) Then
-                val = Math.Floor(Math.Max(valOut, valIn) / Math.Min(valOut, valIn))
+            If (offsetX <> 0 And offsetY <> 0) Then
+                val = Math.Floor(Math.Max(offsetX, offsetY) / Math.Min(offsetX, offsetY))
             Else
-                ' When one difference is 0, val is the other. For valOut 0 and valIn 3, the
+                ' When one difference is 0, val is the other. For offsetX 0 and offsetY 3, the
                 ' offsets become 3 and 0.
-                val = IIf(valOut = 0, valIn, valOut)
+                val = IIf(offsetX = 0, offsetY, offsetX)
             End If
 
-            valOut = Math.Abs(valOut - val)
-            valIn = Math.Abs(valIn - val)
+            offsetX = Math.Abs(offsetX - val)
+            offsetY = Math.Abs(offsetY - val)
 
-            g.DrawImage(bmp, ctrl.Left - valOut, ctrl.Top - valIn, bmp.Width, bmp.Height)
+            g.DrawImage(bmp, ctrl.Left - offsetX, ctrl.Top - offsetY, bmp.Width, bmp.Height)
             g.Dispose()
 
             backImage = newImg
