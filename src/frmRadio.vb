@@ -422,11 +422,7 @@ Public Class frmRadio
 #Region "Creates background for skin i.e transparent background with radio on it"
 
     Public Overloads Sub createSkin(ByVal bitmap As Bitmap, Optional ByVal opacity As Byte = 255)
-        If (bitmap Is Nothing) Then
-            bitmap = drawVolImg(lblVol.Image, bitmap, lblVol)
-        Else
-            bitmap = drawVolImg(lblVol.Image, bitmap, lblVol)
-        End If
+        bitmap = drawVolImg(lblVol.Image, bitmap, lblVol)
 
 
         ' UpdateLayeredWindow is called with AC_SRC_ALPHA, which needs a 32-bit ARGB source. This
