@@ -549,14 +549,14 @@ Public Class frmRadio
 #Region "Draws the pannel to select a channel to the background image"
     Private Function drawPanelImg(ByVal bmp As Bitmap, ByVal ctrl As Control) As Bitmap
         Try
-            Dim lblOffsetWidth, offsetH, squareH, squareW As Integer
-            Dim totOffsetWidth, posX, offsetW, imgWidth As Integer
+            Dim rowTop, offsetH, squareH, squareW As Integer
+            Dim radioHeight, posX, offsetW, imgWidth As Integer
 
-            totOffsetWidth = IIf(Me.Height > backImage.Height, Me.Height, backImage.Height)
+            radioHeight = IIf(Me.Height > backImage.Height, Me.Height, backImage.Height)
             imgWidth = Me.Width
 
             Dim newImg As Bitmap
-            newImg = New Bitmap(imgWidth, totOffsetWidth + bmp.Height, Imaging.PixelFormat.Format32bppArgb)
+            newImg = New Bitmap(imgWidth, radioHeight + bmp.Height, Imaging.PixelFormat.Format32bppArgb)
 
             Dim g As Graphics = Graphics.FromImage(newImg)
             g.DrawImage(backImage, 0, 0, backImage.Width, backImage.Height)
@@ -571,7 +571,7 @@ Public Class frmRadio
             offsetW = Math.Floor(0.09 * backImage.Width)
             offsetH = Math.Floor(0.12 * panelImage.Height)
 
-            lblOffsetWidth = Math.Abs(lblBody.Top - ctrl.Top)
+            rowTop = Math.Abs(lblBody.Top - ctrl.Top)
             posX = 6
 
             Dim labelW As Int32 = Math.Floor(0.44 * backImage.Width)
@@ -604,11 +604,11 @@ Public Class frmRadio
                     lbl = Controls.Item("lbl" & skins(i).ToLower)
                     If (posX + squareW + offsetW >= backImage.Width) Then
                         posX = 6
-                        lblOffsetWidth = lblOffsetWidth + offsetH + squareH
+                        rowTop = rowTop + offsetH + squareH
                     End If
 
                     lbl.Left = posX
-                    lbl.Top = lblOffsetWidth + lblBody.Top + offsetH - 6
+                    lbl.Top = rowTop + lblBody.Top + offsetH - 6
                     lbl.Width = labelW - 3
                     lbl.Height = labelH - 3
                     lbl.Visible = Not isPanelOn
@@ -643,7 +643,7 @@ Public Class frmRadio
     Public Sub addPanelLbl()
         Try
             Dim skinCtrl(skins.Length) As Label
-            Dim squareW, squareH, offsetW, offsetH, posX, lblOffsetWidth As Int32
+            Dim squareW, squareH, offsetW, offsetH, posX, rowTop As Int32
 
             squareW = Math.Floor(0.26 * backImage.Width)
             squareH = Math.Floor(0.17 * Math.Abs(panelImage.Height))
@@ -652,7 +652,7 @@ Public Class frmRadio
             offsetW = Math.Floor(0.04 * backImage.Width)
             offsetH = Math.Floor(0.05 * panelImage.Height)
 
-            lblOffsetWidth = Math.Ceiling(0.08 * panelImage.Height) + lblExpColP.Top
+            rowTop = Math.Ceiling(0.08 * panelImage.Height) + lblExpColP.Top
             posX = Math.Ceiling(0.07 * panelImage.Height)
 
 
@@ -661,7 +661,7 @@ Public Class frmRadio
                     skinCtrl(i) = New Label()
                     If (posX + squareW + offsetW >= backImage.Width) Then
                         posX = Math.Ceiling(0.07 * backImage.Width)
-                        lblOffsetWidth = lblOffsetWidth + offsetH + squareH
+                        rowTop = rowTop + offsetH + squareH
                     End If
 
                     With skinCtrl(i)
@@ -672,7 +672,7 @@ Public Class frmRadio
                         .AutoSize = False
                         .Margin = New Padding(0)
                         .BackColor = Color.Transparent
-                        .Location = New Point(posX, lblOffsetWidth)
+                        .Location = New Point(posX, rowTop)
                         .Size = New Size(squareW, squareH)
                         .Tag = skins(i).ToLower
                         .Visible = False
