@@ -253,11 +253,11 @@ Public Class frmRadio
             totVolImage -= 1
 
             ' Example: volume 20 with totVolImage 10 gives 0.2 * 10 = 2, so file 2 is shown.
-            volFileNum = (wmPlayer.settings.volume / 100) * totVolImage
+            volFileNum = (wmPlayer.settings.volume / maxVol) * totVolImage
             vol = wmPlayer.settings.volume
             lblVol.Image = Image.FromFile(Application.StartupPath & "/skins/" & skinName & "/" & volImgP & "OFF.png")
             'rate of change
-            rateVolIncr = (100 / totVolImage) / 100
+            rateVolIncr = (maxVol / totVolImage) / 100
 
             If (isOn = True) Then
                 backImage = onImage
@@ -351,10 +351,10 @@ Public Class frmRadio
                 backImage = onImage
                 vol = WARegistry.Decrypt(regKey.GetValue("v"))
                 ' Example: stored volume 20 and rateVolIncr 0.1 give Floor(20 / 10) = 2.
-                volFileNum = Math.Floor(vol / (100 * rateVolIncr))
+                volFileNum = Math.Floor(vol / (maxVol * rateVolIncr))
 
-                If (vol >= 100 Or volFileNum >= totVolImage) Then
-                    vol = 100
+                If (vol >= maxVol Or volFileNum >= totVolImage) Then
+                    vol = maxVol
                     volFileNum = totVolImage
                 ElseIf (volFileNum <= 0) Then
                     wmPlayer.settings.volume = volFileNum
@@ -843,13 +843,13 @@ Public Class frmRadio
     Private Sub lblVolI_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblVolI.MouseDown
         If (e.Button = Windows.Forms.MouseButtons.Left) Then
             ' Example: with rateVolIncr 0.1 one click adds 10, so volume 20 becomes 30 and file 3
-            ' is shown. Both are capped at 100 and totVolImage.
-            vol = vol + Math.Floor(100 * rateVolIncr)
-            vol = IIf(vol >= 100, 100, vol)
+            ' is shown. Both are capped at maxVol and totVolImage.
+            vol = vol + Math.Floor(maxVol * rateVolIncr)
+            vol = IIf(vol >= maxVol, maxVol, vol)
 
-            volFileNum = Math.Floor(vol / (100 * rateVolIncr))
-            If (vol >= 100 Or volFileNum >= totVolImage) Then
-                vol = 100
+            volFileNum = Math.Floor(vol / (maxVol * rateVolIncr))
+            If (vol >= maxVol Or volFileNum >= totVolImage) Then
+                vol = maxVol
                 volFileNum = totVolImage
                 wmPlayer.settings.volume = vol
             ElseIf (volFileNum <= 0) Then
@@ -878,9 +878,9 @@ Public Class frmRadio
     Private Sub lblVolD_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblVolD.MouseDown
         If (e.Button = Windows.Forms.MouseButtons.Left) Then
             ' Same step as lblVolI, floored at volume 0 and file 0.
-            vol = vol - Math.Floor(100 * rateVolIncr)
+            vol = vol - Math.Floor(maxVol * rateVolIncr)
             vol = IIf(vol <= 0, 0, vol)
-            volFileNum = Math.Floor(vol / (100 * rateVolIncr))
+            volFileNum = Math.Floor(vol / (maxVol * rateVolIncr))
             If (vol <= 0 Or volFileNum <= 0) Then
                 vol = 0
                 volFileNum = 0
