@@ -1109,9 +1109,9 @@ Public Class frmRadio
         If (connectingForm IsNot Nothing) Then
             ' Centres the splash under lblExpColP. With the designer values, left is form Left +
             ' 89 + 16 - half the splash width + 3, and top is form Top + Abs(123 - 11) + 20 = Top
-            ' + 132. defaultVolume serves here only as the 20-pixel offset.
+            ' + 132.
             connectingForm.Left = Me.Left + (lblExpColP.Left + (lblExpColP.Width / 2)) - (connectingForm.Width / 2) + 3
-            connectingForm.Top = Me.Top + Math.Abs(lblExpColP.Top - lblExpColP.Height) + defaultVolume
+            connectingForm.Top = Me.Top + Math.Abs(lblExpColP.Top - lblExpColP.Height) + 20
         End If
     End Sub
 
