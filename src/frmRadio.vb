@@ -1136,9 +1136,8 @@ Public Class frmRadio
 
     ''' <summary>
     ''' Writes the same defaults under Software\Radion, under Software\WA\Radion and as WARegistry
-    ''' nodes. Keep them in step with defaultChannel, defaultSChannel and defaultVolume, since
-    ''' volume is written as the literal "20". Keys under HKEY_LOCAL_MACHINE usually need
-    ''' administrator rights, and any failure stops the remaining writes silently.
+    ''' nodes. Keys under HKEY_LOCAL_MACHINE usually need administrator rights, and any failure
+    ''' stops the remaining writes silently.
     ''' </summary>
     Public Sub addToRegistry()
         Try
@@ -1150,7 +1149,7 @@ Public Class frmRadio
             key.SetValue("lch", WARegistry.Encrypt(defaultChannel))
             key.SetValue("sch", WARegistry.Encrypt(defaultSChannel))
             key.SetValue("aot", WARegistry.Encrypt("1"))
-            key.SetValue("v", WARegistry.Encrypt("20"))
+            key.SetValue("v", WARegistry.Encrypt(defaultVolume))
 
             WARegistry.CreateExpirySetting("Radion", Now.Date, 30)
 
@@ -1161,11 +1160,11 @@ Public Class frmRadio
             key.SetValue("lch", WARegistry.Encrypt(defaultChannel))
             key.SetValue("sch", WARegistry.Encrypt(defaultSChannel))
             key.SetValue("aot", WARegistry.Encrypt("1"))
-            key.SetValue("v", WARegistry.Encrypt("20"))
+            key.SetValue("v", WARegistry.Encrypt(defaultVolume))
             WARegistry.addNewNode("InstallPath", WARegistry.Encrypt(Application.StartupPath & "/" & Me.ProductName & ".exe"))
             WARegistry.addNewNode("lch", WARegistry.Encrypt(defaultChannel))
             WARegistry.addNewNode("sch", WARegistry.Encrypt(defaultSChannel))
-            WARegistry.addNewNode("v", WARegistry.Encrypt("20"))
+            WARegistry.addNewNode("v", WARegistry.Encrypt(defaultVolume))
             WARegistry.addNewNode("aot", WARegistry.Encrypt("1"))
 
             WARegistry.CreatePermanentSetting("WA", "Radion", Now.Date, 30)
