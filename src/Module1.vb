@@ -90,7 +90,7 @@ Module Module1
     Public Sub readSkin(ByVal fileName As String, ByVal skinName As String, ByVal skinFrm As frmRadio)
         Dim file As StreamReader
         Try
-            Dim intActNode, skinNode As XmlNode
+            Dim childNode, skinNode As XmlNode
             Dim foundSubNode As Boolean = False
 
             ' The table is cleared first, so a failed load leaves it empty or partly filled.
@@ -103,16 +103,16 @@ Module Module1
             ' Takes the first element with this tag anywhere in the file. If none exists,
             ' FirstChild throws, the Catch returns silently, and the table stays empty.
             skinNode = skinFile.GetElementsByTagName(skinName).Item(0)
-            intActNode = skinNode.FirstChild
-            While Not intActNode Is Nothing
+            childNode = skinNode.FirstChild
+            While Not childNode Is Nothing
                 ' Empty elements are skipped. A control with no saved position stays put, and an
                 ' empty value such as <url/> never reaches the table.
-                If intActNode.HasChildNodes Then
-                    Dim subNode As XmlNode = intActNode.FirstChild
+                If childNode.HasChildNodes Then
+                    Dim subNode As XmlNode = childNode.FirstChild
                     For j = 0 To nodeCtrl.Length - 1
-                        If intActNode.Name = nodeCtrl(j)(0).ToString Then
-                            For Each kt As Control In skinFrm.Controls
-                                If kt.Name = nodeCtrl(j)(1).ToString Then
+                        If childNode.Name = nodeCtrl(j)(0).ToString Then
+                            For Each ctrl As Control In skinFrm.Controls
+                                If ctrl.Name = nodeCtrl(j)(1).ToString Then
                                     While Not subNode Is Nothing
                                         If subNode.NodeType = XmlNodeType.Element Then
                                             Select Case subNode.Name
@@ -120,10 +120,10 @@ Module Module1
                                                 ' Integer. Non-numeric text throws and ends the
                                                 ' whole load, leaving the controls already placed
                                                 ' where they were moved.
-                                                Case "left" : kt.Left = subNode.InnerText
-                                                Case "top" : kt.Top = subNode.InnerText
-                                                Case "width" : kt.Width = subNode.InnerText
-                                                Case "height" : kt.Height = subNode.InnerText
+                                                Case "left" : ctrl.Left = subNode.InnerText
+                                                Case "top" : ctrl.Top = subNode.InnerText
+                                                Case "width" : ctrl.Width = subNode.InnerText
+                                                Case "height" : ctrl.Height = subNode.InnerText
                                             End Select
                                         End If
                                         subNode = subNode.NextSibling
@@ -136,8 +136,8 @@ Module Module1
                             For Each skinV As String In skinValues
                                 ' ContainsKey keeps a repeated element from making Add throw, so
                                 ' the first occurrence wins.
-                                If skinV = intActNode.Name And Not skinFrm.table.ContainsKey(intActNode.Name) Then
-                                    skinFrm.table.Add(intActNode.Name, intActNode.InnerText)
+                                If skinV = childNode.Name And Not skinFrm.table.ContainsKey(childNode.Name) Then
+                                    skinFrm.table.Add(childNode.Name, childNode.InnerText)
                                     foundSubNode = True
                                     Exit For
                                 End If
@@ -149,7 +149,7 @@ Module Module1
                         End If
                     Next
                 End If
-                intActNode = intActNode.NextSibling
+                childNode = childNode.NextSibling
             End While
             Return
         Catch ex As Exception
