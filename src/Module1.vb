@@ -44,11 +44,11 @@ Module Module1
             ' A node is written for every pair even when no control on the form has that name. It
             ' is then empty, and readSkin skips it.
             For i = 0 To nodeCtrl.Length - 1
-                newSubNode = addNewNode(nodeCtrl(i)(0).ToString, newSkinNode)
+                newSubNode = addNewNode(nodeCtrl(i)(0), newSkinNode)
                 ' Only the form's top-level controls are searched. Controls inside containers are
                 ' not found.
                 For Each ctrl As Control In skinForm.Controls
-                    If ctrl.Name = nodeCtrl(i)(1).ToString Then
+                    If ctrl.Name = nodeCtrl(i)(1) Then
                         addNewNode("left", newSubNode).InnerText = ctrl.Left
                         addNewNode("top", newSubNode).InnerText = ctrl.Top
                         addNewNode("width", newSubNode).InnerText = ctrl.Width
@@ -110,9 +110,9 @@ Module Module1
                 If childNode.HasChildNodes Then
                     Dim subNode As XmlNode = childNode.FirstChild
                     For j = 0 To nodeCtrl.Length - 1
-                        If childNode.Name = nodeCtrl(j)(0).ToString Then
+                        If childNode.Name = nodeCtrl(j)(0) Then
                             For Each ctrl As Control In skinFrm.Controls
-                                If ctrl.Name = nodeCtrl(j)(1).ToString Then
+                                If ctrl.Name = nodeCtrl(j)(1) Then
                                     While Not subNode Is Nothing
                                         If subNode.NodeType = XmlNodeType.Element Then
                                             Select Case subNode.Name
