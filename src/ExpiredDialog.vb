@@ -39,8 +39,8 @@ Public NotInheritable Class ExpiredDialog
             IO.File.Delete(sFilename)
 
         Catch ex As System.Exception
-            MsgBox("To purchase " + Me.ProductName + " go to the following URL: " + Chr(13) + Chr(10) + Chr(13) + Chr(10) + _
-                   "http://store.kagi.com/cgi-bin/store.cgi?storeID=YOUR_STORE_ID", MsgBoxStyle.Information, "Purchase " + Me.ProductName)
+            MsgBox("To purchase " + Me.ProductName + " go to the following URL: " + vbCrLf + vbCrLf + _
+                   purchaseURL, MsgBoxStyle.Information, "Purchase " + Me.ProductName)
         End Try
     End Sub
     Public Sub New()
@@ -54,7 +54,7 @@ Public NotInheritable Class ExpiredDialog
             ApplicationTitle = System.IO.Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
         End If
 
-        expiryMsg = "The 30 day free trial period is over." + Chr(13) + Chr(10) + ApplicationTitle + " will continue to work with limited functionality." + Chr(13) + Chr(10) + _
+        expiryMsg = "The 30 day free trial period is over." + vbCrLf + ApplicationTitle + " will continue to work with limited functionality." + vbCrLf + _
         "For full functionality kindly buy " + ApplicationTitle + "."
         lblMsg.Text = expiryMsg
         ' The main form must already exist when this dialog is constructed.
